@@ -1,0 +1,4 @@
+namespace TestResendFax.My {
+    internal partial class MyApplication {
+    }
+}

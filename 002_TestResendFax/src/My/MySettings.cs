@@ -1,0 +1,6 @@
+namespace TestResendFax.My {
+    
+    
+    internal sealed partial class MySettings {
+    }
+}
