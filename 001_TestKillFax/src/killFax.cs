@@ -17,7 +17,7 @@ namespace TestKillFax
 		private static Hashtable nvc;
 
 		[System.STAThread()]
-		public static void main()
+		public static void Main()
 		{
 			string emailAddress;
 			string ps;

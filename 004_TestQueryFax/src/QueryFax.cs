@@ -12,7 +12,7 @@ namespace TestQueryFax
         private static Hashtable nvc;
 
         [System.STAThreadAttribute()]
-        public static void main()
+        public static void Main()
         {
             TorleNor.TorleNor miviroService;
             string emailAddress, Host, Port, Password, UserCode;
