@@ -22,6 +22,7 @@ void Queue(Fax fax, string destination)
 {
     fax.Destination = destination;
     fax.QueuedAt = DateTime.UtcNow;
+    fax.DeliveredAt = null;
     fax.Status = destination.Any(char.IsDigit) ? "Queued" : "Failed";
     fax.FailureReason = fax.Status == "Failed" ? "Destination " + destination + " is not a fax number" : "";
 }
@@ -51,8 +52,9 @@ app.MapPost("/webtools/sendfax/SendFaxManagerService", async (HttpRequest reques
     if (!accounts.TryGetValue(email, out var password) || password != Arg("password"))
         return Fault("Invalid email address or password");
 
-    XElement Reply(params (string Name, object Value)[] parts) =>
-        new(types + (name + "Response"), parts.Select(p => new XElement(types + p.Name, p.Value)));
+    // A part with no value is left out of the reply.
+    XElement Reply(params (string Name, object? Value)[] parts) =>
+        new(types + (name + "Response"), parts.Where(p => p.Value != null).Select(p => new XElement(types + p.Name, p.Value)));
 
     lock (faxes)
     {
@@ -79,20 +81,16 @@ app.MapPost("/webtools/sendfax/SendFaxManagerService", async (HttpRequest reques
                 if (resent)
                 {
                     found.Attempt++;
-                    found.DeliveredAt = null;
                     Queue(found, Arg("destination"));
                 }
                 return Envelope(Reply(("Status", found.Status), ("FailureReason", resent ? found.FailureReason : "The fax is still queued")), 200);
             default:
                 var sent = found.DeliveredAt.HasValue;
-                var reply = Reply(("Destination", found.Destination), ("emailAddress", email), ("userCode", userCode),
+                return Envelope(Reply(("Destination", found.Destination), ("emailAddress", email), ("userCode", userCode),
                     ("AccountCode", found.AccountCode), ("Status", found.Status), ("FailureReason", found.FailureReason),
                     ("PagesSent", sent ? found.Documents : 0), ("AttemptNumber", found.Attempt), ("CSI", sent ? found.Destination : ""),
-                    ("TransactionId", found.TransactionId));
-                if (sent)
-                    reply.Element(types + "TransactionId")!.AddBeforeSelf(new XElement(types + "LastDeliveryDate",
-                        XmlConvert.ToString(found.DeliveredAt!.Value, XmlDateTimeSerializationMode.Utc)));
-                return Envelope(reply, 200);
+                    ("LastDeliveryDate", sent ? XmlConvert.ToString(found.DeliveredAt!.Value, XmlDateTimeSerializationMode.Utc) : null),
+                    ("TransactionId", found.TransactionId)), 200);
         }
     }
 });

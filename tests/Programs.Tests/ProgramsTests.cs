@@ -88,8 +88,8 @@ public class ProgramsTests : IClassFixture<FaxServer>
     private string[] Account(string password = "secret") =>
         new[] { "/h:localhost", $"/p:{server.Port}", "/e:user@localhost", $"/P:{password}" };
 
-    private string Send(string userCode, string destination = "5551234") =>
-        Run("005_TestSendFax", Account().Concat(new[] { $"/d:{destination}", "/A:ACC1", $"/u:{userCode}", "/f:" + string.Join(";", server.Files) }).ToArray());
+    private string Send(string userCode) =>
+        Run("005_TestSendFax", Account().Concat(new[] { "/d:5551234", "/A:ACC1", $"/u:{userCode}", "/f:" + string.Join(";", server.Files) }).ToArray());
 
     private static string NewUserCode() => "UC" + Guid.NewGuid().ToString("N");
 
