@@ -22,7 +22,7 @@ Imports System.Xml.Serialization
         ''' <summary>
         ''' Tells whether lastDeliveryDate holds a real value. Read the date only when this is True.
         ''' </summary>
-        Public LastDeliveryDateSpecified As Boolean
+        Public lastDeliveryDateSpecified As Boolean
         Public transactionId As String
 
         ''' <summary>

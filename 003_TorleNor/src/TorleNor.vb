@@ -269,7 +269,7 @@ Public Class TorleNor
         ' Entries keep the order of the list passed in.
         For Each attachment As FileInfo In files
             Try
-                ReDim Preserve list(index + 1)
+                ReDim Preserve list(index)
                 Dim tmp As New Data()
                 tmp.fileType = attachment.Extension
 

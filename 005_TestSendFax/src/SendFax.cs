@@ -192,10 +192,9 @@ namespace TestSendFax
 
 		private static List<FileInfo> getAttachments(string filesstring)
 		{
-			// Each segment becomes a FileInfo without checking that it exists. A trailing ';'
-			// yields an empty segment, and new FileInfo("") throws ArgumentException, which is not
-			// caught here.
-			string[] sPath = filesstring.Split(';');
+			// Each segment becomes a FileInfo without checking that it exists. Empty segments, as
+			// from a trailing ';', are skipped.
+			string[] sPath = filesstring.Split(new[] { ';' }, StringSplitOptions.RemoveEmptyEntries);
 			List<FileInfo> attachments = new List<FileInfo>();
 
 			for (int i = 0; i <= sPath.Length - 1; i++)

@@ -48,4 +48,27 @@ Public Class TorleNorTests
             System.IO.File.Delete(file)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AQueryReplyWithADeliveryDateMarksItSpecified()
+        Dim xml As String = "<QueryFaxResponse><status>Sent</status><lastDeliveryDate>2026-12-15T03:10:53Z</lastDeliveryDate></QueryFaxResponse>"
+        Dim reply = CType(New System.Xml.Serialization.XmlSerializer(GetType(QueryFaxResponse)).Deserialize(New StringReader(xml)), QueryFaxResponse)
+        Assert.True(reply.lastDeliveryDateSpecified)
+        Assert.Equal(New DateTime(2026, 12, 15, 3, 10, 53, DateTimeKind.Utc), reply.lastDeliveryDate.ToUniversalTime())
+    End Sub
+
+    <Fact>
+    Public Sub EachAttachmentFillsOneSlotInOrder()
+        Dim files As New List(Of FileInfo) From {New FileInfo(Path.GetTempFileName()), New FileInfo(Path.GetTempFileName())}
+        Try
+            System.IO.File.WriteAllText(files(1).FullName, "page")
+            Dim getFaxdatafiles = GetType(Global.TorleNor.TorleNor).GetMethod("getFaxdatafiles", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+            Dim list = CType(getFaxdatafiles.Invoke(Nothing, New Object() {files}), Data())
+            Assert.Equal(2, list.Length)
+            Assert.Equal("", list(0).fileContent)
+            Assert.Equal(Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes("page")), list(1).fileContent)
+        Finally
+            files.ForEach(Sub(f) f.Delete())
+        End Try
+    End Sub
 End Class
