@@ -1,4 +1,4 @@
-// Stand-in for the fax web service that 003_TorleNor talks to: a small SOAP 1.1 server over HTTPS
+// Stand-in for the fax web service that TorleNor talks to: a small SOAP 1.1 server over HTTPS
 // on localhost that sends, queries, kills and resends faxes held in memory while it runs.
 using System.Xml;
 using System.Xml.Linq;

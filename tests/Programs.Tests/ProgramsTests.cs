@@ -73,9 +73,9 @@ public class ProgramsTests : IClassFixture<FaxServer>
     public ProgramsTests(FaxServer server) => this.server = server;
 
     /// <summary>Runs a program as a user does, with mono, and returns what it printed.</summary>
-    private static string Run(string folder, params string[] args)
+    private static string Run(string program, params string[] args)
     {
-        var exe = Path.Combine(FaxServer.Root, folder, "src", "bin", FaxServer.Configuration, "net48", folder[4..] + ".exe");
+        var exe = Path.Combine(FaxServer.Root, program, "bin", FaxServer.Configuration, "net48", program + ".exe");
         var start = new ProcessStartInfo("mono") { UseShellExecute = false, RedirectStandardOutput = true };
         start.ArgumentList.Add(exe);
         foreach (var arg in args) start.ArgumentList.Add(arg);
@@ -89,7 +89,7 @@ public class ProgramsTests : IClassFixture<FaxServer>
         new[] { "/h:localhost", $"/p:{server.Port}", "/e:user@localhost", $"/P:{password}" };
 
     private string Send(string userCode) =>
-        Run("005_TestSendFax", Account().Concat(new[] { "/d:5551234", "/A:ACC1", $"/u:{userCode}", "/f:" + string.Join(";", server.Files) }).ToArray());
+        Run("TestSendFax", Account().Concat(new[] { "/d:5551234", "/A:ACC1", $"/u:{userCode}", "/f:" + string.Join(";", server.Files) }).ToArray());
 
     private static string NewUserCode() => "UC" + Guid.NewGuid().ToString("N");
 
@@ -107,7 +107,7 @@ public class ProgramsTests : IClassFixture<FaxServer>
     {
         var userCode = NewUserCode();
         Send(userCode);
-        var output = Run("004_TestQueryFax", Account().Append($"/u:{userCode}").ToArray());
+        var output = Run("TestQueryFax", Account().Append($"/u:{userCode}").ToArray());
         Assert.Contains("QueryFax Response Destination : 5551234", output);
         Assert.Contains("QueryFax Response Account Code : ACC1", output);
         Assert.Contains("QueryFax Response Status : Queued", output);
@@ -119,7 +119,7 @@ public class ProgramsTests : IClassFixture<FaxServer>
     {
         var userCode = NewUserCode();
         Send(userCode);
-        Assert.Contains("KillFax Response : Killed", Run("001_TestKillFax", Account().Append($"/u:{userCode}").ToArray()));
+        Assert.Contains("KillFax Response : Killed", Run("TestKillFax", Account().Append($"/u:{userCode}").ToArray()));
     }
 
     [Fact]
@@ -127,18 +127,18 @@ public class ProgramsTests : IClassFixture<FaxServer>
     {
         var userCode = NewUserCode();
         Send(userCode);
-        Run("001_TestKillFax", Account().Append($"/u:{userCode}").ToArray());
-        Assert.Contains("ResendFax Response : Queued", Run("002_TestResendFax", Account().Concat(new[] { $"/u:{userCode}", "/d:5559876" }).ToArray()));
-        var query = Run("004_TestQueryFax", Account().Append($"/u:{userCode}").ToArray());
+        Run("TestKillFax", Account().Append($"/u:{userCode}").ToArray());
+        Assert.Contains("ResendFax Response : Queued", Run("TestResendFax", Account().Concat(new[] { $"/u:{userCode}", "/d:5559876" }).ToArray()));
+        var query = Run("TestQueryFax", Account().Append($"/u:{userCode}").ToArray());
         Assert.Contains("QueryFax Response Destination : 5559876", query);
         Assert.Contains("QueryFax Response Attempt Number : 2", query);
     }
 
     [Theory]
-    [InlineData("001_TestKillFax", "Usage : KillFax")]
-    [InlineData("002_TestResendFax", "Usage : ResendFax")]
-    [InlineData("004_TestQueryFax", "Usage : QueryFax")]
-    [InlineData("005_TestSendFax", "Usage : SendFax")]
+    [InlineData("TestKillFax", "Usage : KillFax")]
+    [InlineData("TestResendFax", "Usage : ResendFax")]
+    [InlineData("TestQueryFax", "Usage : QueryFax")]
+    [InlineData("TestSendFax", "Usage : SendFax")]
     public void ArgumentsAreChecked(string program, string usage)
     {
         var missing = Run(program, "/h:localhost");
@@ -150,16 +150,16 @@ public class ProgramsTests : IClassFixture<FaxServer>
     [Fact]
     public void SendFaxWithoutFilesPrintsItsMessage()
     {
-        var output = Run("005_TestSendFax", Account().Append("/d:5551234").ToArray());
+        var output = Run("TestSendFax", Account().Append("/d:5551234").ToArray());
         Assert.Contains("/f:<filepath> Must have at least one file to fax.", output);
         Assert.DoesNotContain("Usage", output);
     }
 
     [Theory]
-    [InlineData("001_TestKillFax", "Kill Fax Exception: ")]
-    [InlineData("002_TestResendFax", "Resend Fax Exception: ")]
-    [InlineData("004_TestQueryFax", "Query Fax Exception: ")]
-    [InlineData("005_TestSendFax", "Send Fax Exception: ")]
+    [InlineData("TestKillFax", "Kill Fax Exception: ")]
+    [InlineData("TestResendFax", "Resend Fax Exception: ")]
+    [InlineData("TestQueryFax", "Query Fax Exception: ")]
+    [InlineData("TestSendFax", "Send Fax Exception: ")]
     public void AWrongPasswordPrintsTheServiceFault(string program, string prefix)
     {
         var args = Account("wrong").Concat(new[] { "/u:UC1", "/d:5551234", "/f:" + server.Files[0] }).ToArray();
