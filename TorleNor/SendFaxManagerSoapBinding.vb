@@ -160,8 +160,6 @@ Public Class SendFaxManagerSoapBinding
         ' before trusting the date.
         LastDeliveryDateSpecified = CType(results(10), Boolean)
         TransactionId = CType(results(11), String)
-        Dim QueryFaxReply As New QueryFaxResponse(emailAddress, CType(results(0), String), AccountCode, userCode, Status, FailureReason, PagesSent, AttemptNumber, CSI, LastDeliveryDate, LastDeliveryDateSpecified, TransactionId)
-
         Return CType(results(0), String)
     End Function
 

@@ -113,7 +113,6 @@ Public Class TorleNor
         Dim attemptNumber As String = String.Empty
         Dim CSI As String = String.Empty
         Dim transId As String = String.Empty
-        Dim response As QueryFaxResponse
 
 
         'Builds the endpoint and checks that email and password
@@ -134,9 +133,7 @@ Public Class TorleNor
             'execute query
             Dim destination As String = sendFaxManager.QueryFax(email, accountPassword, userCode, account, status, failureReason, pagesSent, attemptNumber, CSI, lastDeliveryDate, LastDeliveryDateSpecified, transId)
             'transform response
-            response = New QueryFaxResponse(emailAddress, destination, account, userCode, status, failureReason, pagesSent, attemptNumber, CSI, lastDeliveryDate, LastDeliveryDateSpecified, transId)
-            'return the response object
-            queryFax = response
+            queryFax = New QueryFaxResponse(emailAddress, destination, account, userCode, status, failureReason, pagesSent, attemptNumber, CSI, lastDeliveryDate, LastDeliveryDateSpecified, transId)
         Catch e As Exception
             Throw New MIVIROException("Query Fax Exception", e)
         End Try
@@ -181,8 +178,7 @@ Public Class TorleNor
             sendFaxManager.Url = endPoint
             ' Credentials come from the properties at call time, after efsInit has checked that
             ' they are not empty.
-            Dim transactionId As String = sendFaxManager.SendFax(emailAddress, Password, destination, accountCode, userCode, list, tsi, alternateDeliveryNotice, deliveryNoticeType, faxResolution, [to], [from])
-            response = transactionId
+            response = sendFaxManager.SendFax(emailAddress, Password, destination, accountCode, userCode, list, tsi, alternateDeliveryNotice, deliveryNoticeType, faxResolution, [to], [from])
         Catch e As Exception
             Throw New MIVIROException("Send Fax Exception", e)
         End Try
@@ -198,7 +194,7 @@ Public Class TorleNor
     ''' <param name="userCode">The unique identification number to be used to identify uniquely faxes.</param>
     ''' <returns>The removal status if succesful.</returns>
     Public Function KillFaxResponse(ByVal userCode As String) As String
-        Dim removalStatus As String = String.Empty
+        Dim failureReason As String = String.Empty
 
         'make sure the connection has all it's credentials
         efsInit()
@@ -206,15 +202,12 @@ Public Class TorleNor
         'make the API call
         Dim response As String
         Dim sendFaxManager As New SendFaxManagerSoapBinding
-        Dim email As String = emailAddress
-        Dim accountPassword As String = Password
         ' Same wrapping as queryFax: efsInit failures pass through unchanged, and errors from the
         ' call get the "Kill Fax Exception: " prefix.
         Try
             'create endPoint
             sendFaxManager.Url = endPoint
-            Dim transactionId As String = sendFaxManager.KillFax(email, accountPassword, userCode, removalStatus)
-            response = transactionId
+            response = sendFaxManager.KillFax(emailAddress, Password, userCode, failureReason)
         Catch e As Exception
             Throw New MIVIROException("Kill Fax Exception", e)
         End Try
@@ -230,7 +223,7 @@ Public Class TorleNor
     ''' <param name="destination">The destination fax number.</param>
     ''' <returns>The status of the resend when succesful.</returns>
     Public Function resendFaxResponse(ByVal userCode As String, ByVal destination As String) As String
-        Dim resendFaxStatus As String = String.Empty
+        Dim failureReason As String = String.Empty
 
         'make sure the connection has all it's credentials
         efsInit()
@@ -238,16 +231,13 @@ Public Class TorleNor
         'Make the API call
         Dim response As String
         Dim sendFaxManager As New SendFaxManagerSoapBinding
-        Dim email As String = emailAddress
-        Dim accountPassword As String = Password
 
         ' Errors from the call get the "Resend Fax Exception: " prefix. Credential failures from
         ' efsInit arrive unwrapped.
         Try
             'create endPoint
             sendFaxManager.Url = endPoint
-            Dim transactionId As String = sendFaxManager.ResendFax(email, accountPassword, userCode, destination, resendFaxStatus)
-            response = transactionId
+            response = sendFaxManager.ResendFax(emailAddress, Password, userCode, destination, failureReason)
         Catch e As Exception
             Throw New MIVIROException("Resend Fax Exception", e)
         End Try
@@ -270,14 +260,14 @@ Public Class TorleNor
         For Each attachment As FileInfo In files
             Try
                 ReDim Preserve list(index)
-                Dim tmp As New Data()
-                tmp.fileType = attachment.Extension
+                Dim faxData As New Data()
+                faxData.fileType = attachment.Extension
 
                 ' The whole file is held in memory along with its Base64 copy. For example, a
                 ' 3,000-byte file becomes a 4,000-character string.
                 Dim buffer As Byte() = System.IO.File.ReadAllBytes(attachment.FullName)
-                tmp.fileContent = Convert.ToBase64String(buffer)
-                list(index) = tmp
+                faxData.fileContent = Convert.ToBase64String(buffer)
+                list(index) = faxData
                 index = index + 1
             Catch e As IOException
                 ' Only IOException is caught here. The new exception names the file but not the
