@@ -20,7 +20,7 @@ namespace TestKillFax
 		public static void Main()
 		{
 			string emailAddress;
-			string ps;
+			string password;
 			string userCode;
 			string HOST;
 
@@ -65,7 +65,7 @@ namespace TestKillFax
 				return;
 			}
 			if (nvc.ContainsKey("P")) {
-				ps = Conversions.ToString(nvc["P"]);
+				password = Conversions.ToString(nvc["P"]);
 			} else {
 				Console.WriteLine();
 				Console.WriteLine( "/P:<Password> required field");
@@ -87,7 +87,7 @@ namespace TestKillFax
 			miviro.Host = HOST;
 			// A non-numeric port throws here, outside the try around the service call.
 			miviro.Port = Conversions.ToInteger(PORT);
-			miviro.Password = ps;
+			miviro.Password = password;
 			miviro.emailAddress = emailAddress;
 
 			try {
@@ -126,22 +126,18 @@ namespace TestKillFax
 
 			string[] args = Environment.GetCommandLineArgs();
 
-			checked {
-				int Max = args.Length - 1;
-				// Starts at 1 because element 0 of GetCommandLineArgs is the program itself.
-				for (int I = 1; I <= Max; I++) {
-					//skip ahead and look at the commandline parameters
-					Match m = rxParams.Match(args[I]);
-					if (m.Success) {
-						// A repeated switch name makes Add throw, which main reports through the
-						// same catch as an invalid parameter.
-						cmdLine.Add(m.Groups["name"].ToString(), m.Groups["value"].ToString());
-					}
-					else {
-						//this indicates that there's a handle exception...
-						throw new Exception("Invalid parameter:" + args[I]);
-					}
-					m = null;
+			// Starts at 1 because element 0 of GetCommandLineArgs is the program itself.
+			for (int I = 1; I <= args.Length - 1; I++) {
+				//skip ahead and look at the commandline parameters
+				Match m = rxParams.Match(args[I]);
+				if (m.Success) {
+					// A repeated switch name makes Add throw, which main reports through the
+					// same catch as an invalid parameter.
+					cmdLine.Add(m.Groups["name"].ToString(), m.Groups["value"].ToString());
+				}
+				else {
+					//this indicates that there's a handle exception...
+					throw new Exception("Invalid parameter:" + args[I]);
 				}
 			}
 

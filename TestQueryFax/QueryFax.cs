@@ -157,9 +157,7 @@ namespace TestQueryFax
 
             args = System.Environment.GetCommandLineArgs();
             // Index 0 of GetCommandLineArgs is the program itself, so parsing starts at 1.
-            int i2 = 1;
-            int num = (args.Length - 1);
-            for (int i = i2; i <= num; ++i)
+            for (int i = 1; i <= args.Length - 1; ++i)
             {
                 m = r.Match(args[i]);
                 if (m.Success)
@@ -175,7 +173,6 @@ namespace TestQueryFax
                     // and exits.
                     throw new Exception("Invalid parameter:" + args[i]);
                 }
-                m = null;
             }
             return ht;
         }

@@ -178,7 +178,6 @@ namespace TestResendFax
                     // message and exits without usage text.
                     throw new Exception(("Invalid parameter:" + args[i]));
                 }
-                m = null;
             }
             return ht;
         }

@@ -140,8 +140,8 @@ namespace TestSendFax
 				ADAddress = emailAddress;
 			}
 
-			string coverOption = "ALL";
-			string priority = "Normal";
+			string deliveryNoticeType = "ALL";
+			string faxResolution = "Normal";
 
 			string toStr;
 			if (nvc.ContainsKey("T"))
@@ -180,7 +180,7 @@ namespace TestSendFax
 
 			try
 			{
-				string responseString = torleNor.sendFax(destination, accountCode, userCode, TSI, ADAddress, coverOption, priority, toStr, frStr, attachments);
+				string responseString = torleNor.sendFax(destination, accountCode, userCode, TSI, ADAddress, deliveryNoticeType, faxResolution, toStr, frStr, attachments);
 				Console.WriteLine("SendFax Response Transaction ID: " + responseString);
 				Console.WriteLine("User Code: " + userCode);
 			}
